@@ -267,7 +267,7 @@ Public Class Zaltetor
             My.Settings.Save()
 
             licFrm.ToolStripStatusLabel1.Text = "Click Get My Authentication Code to visit the Zaltetor® site and obtain your code."
-            licFrm.TextBox1.Text = "Paste your Authentication Code here."
+            licFrm.TextBox1.Text = "Paste your Authenticaton Code here."
 
             Application.DoEvents()
 

@@ -42,6 +42,16 @@ Public Class RibbonTests
     End Sub
 
     <Fact>
+    Public Sub RibbonCloseSavesTheSettings()
+        Saved("", "", False, False)
+        MySettings.Default.Save()
+        MySettings.Default.organizationName = "Acme"
+        OnUi(AddressOf Ribbon.RaiseClose)
+        MySettings.Default.Reload()
+        Assert.Equal("Acme", MySettings.Default.organizationName)
+    End Sub
+
+    <Fact>
     Public Sub GoWithAnEmptyQuerySaysOopsAndOpensNoDialog()
         Saved("", "", False, False)
         OnUi(Sub() Ribbon.EditBox1.Text = "")

@@ -35,14 +35,16 @@ Public Class ExcelHost
                 tabs.TabPages.Add(page)
             Next
         Next
-        Controls.Add(tabs)
         For Each pane In AddIn.CustomTaskPanes
-            Dim dock As New Panel With {.Dock = DockStyle.Right, .Width = 420, .Visible = pane.Visible}
+            Dim dock As New Panel With {.Dock = DockStyle.Right, .Width = 420, .Visible = pane.Visible, .BorderStyle = BorderStyle.FixedSingle}
             pane.Control.Dock = DockStyle.Fill
             dock.Controls.Add(pane.Control)
+            dock.Controls.Add(New Label With {.Dock = DockStyle.Top, .Text = pane.Title})
             AddHandler pane.VisibleChanged, Sub(sender, e) dock.Visible = DirectCast(sender, Microsoft.Office.Tools.CustomTaskPane).Visible
             Controls.Add(dock)
         Next
+        ' Added last, so it is docked first and spans the window.
+        Controls.Add(tabs)
     End Sub
 
     Private Function ItemsPanel(ByVal items As List(Of RibbonComponent), ByVal direction As FlowDirection) As Control
@@ -77,7 +79,7 @@ Public Class ExcelHost
             Dim pressed As New Button With {.AutoSize = True, .Text = button.Label}
             If button.ShowImage AndAlso button.Image IsNot Nothing Then
                 pressed.Image = button.Image
-                pressed.TextImageRelation = TextImageRelation.ImageAboveText
+                pressed.TextImageRelation = TextImageRelation.ImageBeforeText
             End If
             AddHandler pressed.Click, Sub(sender, e) Run(AddressOf button.PerformClick)
             made = pressed
