@@ -6,6 +6,6 @@ packages="mono-runtime mono-devel libmono-system-windows-forms4.0-cil libmono-sy
     libmono-system-xml-linq4.0-cil ca-certificates-mono xvfb xauth openssl curl"
 if ! dpkg -s $packages > /dev/null 2>&1; then
     apt-get update -q
-    DEBIAN_FRONTEND=noninteractive apt-get install -y -q --no-install-recommends $packages
+    DEBIAN_FRONTEND=noninteractive apt-get install -y -q $packages
 fi
 bash "$(dirname "$0")/content-service.sh"
