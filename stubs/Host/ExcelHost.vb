@@ -12,6 +12,7 @@ Public Class ExcelHost
 
     <STAThread>
     Public Shared Sub Main()
+        AddHandler Application.ThreadException, Sub(sender, e) Console.Error.WriteLine(e.Exception)
         Application.Run(New ExcelHost)
     End Sub
 
