@@ -1,7 +1,8 @@
 ' Stand-in for Excel, the add-in's host: one window that loads the add-in as Excel does (the
 ' application factory, ThisAddIn and its Startup), shows its ribbon tab as plain controls and
 ' each custom task pane docked at the right while the pane is visible. Ribbon Load runs once the
-' tab is shown; ribbon Close and add-in Shutdown run when the window closes.
+' tab is shown; ribbon Close and add-in Shutdown run when the window closes. As in Excel, an
+' exception from an add-in handler is written to standard error and the window stays up.
 Public Class ExcelHost
     Inherits Form
 
@@ -29,7 +30,7 @@ Public Class ExcelHost
                 Dim strip As New FlowLayoutPanel With {.Dock = DockStyle.Fill}
                 For Each group In ribbonTab.Groups
                     Dim box As New GroupBox With {.Text = group.Label, .AutoSize = True}
-                    box.Controls.Add(ItemsPanel(group.Items, FlowDirection.LeftToRight))
+                    box.Controls.Add(ItemsPanel(group.Items))
                     strip.Controls.Add(box)
                 Next
                 page.Controls.Add(strip)
@@ -48,8 +49,8 @@ Public Class ExcelHost
         Controls.Add(tabs)
     End Sub
 
-    Private Function ItemsPanel(ByVal items As List(Of RibbonComponent), ByVal direction As FlowDirection) As Control
-        Dim panel As New FlowLayoutPanel With {.FlowDirection = direction, .AutoSize = True, .Location = New Point(6, 18), .MaximumSize = New Size(560, 0)}
+    Private Function ItemsPanel(ByVal items As List(Of RibbonComponent)) As Control
+        Dim panel As New FlowLayoutPanel With {.AutoSize = True, .Location = New Point(6, 18), .MaximumSize = New Size(560, 0)}
         For Each item In items
             panel.Controls.Add(ItemControl(item))
         Next
@@ -59,7 +60,7 @@ Public Class ExcelHost
     Private Function ItemControl(ByVal item As RibbonComponent) As Control
         Dim made As Control
         If TypeOf item Is RibbonButtonGroup Then
-            made = ItemsPanel(DirectCast(item, RibbonButtonGroup).Items, FlowDirection.LeftToRight)
+            made = ItemsPanel(DirectCast(item, RibbonButtonGroup).Items)
         ElseIf TypeOf item Is RibbonEditBox Then
             Dim edit = DirectCast(item, RibbonEditBox)
             Dim box As New TextBox With {.Width = 360, .Text = edit.Text}
