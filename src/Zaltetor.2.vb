@@ -27,25 +27,29 @@ Public Class Zaltetor
         'Determine Excel version being used
         Try
             Dim objApplication As Object
-            ' CreateObject starts its own Excel instance only to read the version. It is released
-            ' and collected below so that the instance does not stay alive.
+            ' CreateObject starts its own Excel instance only to read the version. It is quit,
+            ' released and collected below, even when reading fails, so that it does not stay alive.
             objApplication = CreateObject("Excel.Application")
 
 
-            ' Excel reports its version as text such as "16.0", so 14.x maps to excel2010, 15.x to
-            ' excel2013 and 16 or above to excel2016. Any failure while creating or reading the
-            ' instance falls through to the plain "excel" value.
-            If CDec(objApplication.version) < 14 Then
-                ver = "excel2007"
-            ElseIf CDec(objApplication.version) >= 14 And CDec(objApplication.version) < 15 Then
-                ver = "excel2010"
-            ElseIf CDec(objApplication.version) >= 15 And CDec(objApplication.version) < 16 Then
-                ver = "excel2013"
-            ElseIf CDec(objApplication.version) >= 16 Then
-                ver = "excel2016"
-            End If
-            Marshal.ReleaseComObject(objApplication)
-            GC.Collect()
+            ' Excel reports its version as text such as "16.0" in any locale, so 14.x maps to
+            ' excel2010, 15.x to excel2013 and 16 or above to excel2016. Any failure while creating
+            ' or reading the instance falls through to the plain "excel" value.
+            Try
+                If Val(objApplication.version) < 14 Then
+                    ver = "excel2007"
+                ElseIf Val(objApplication.version) >= 14 And Val(objApplication.version) < 15 Then
+                    ver = "excel2010"
+                ElseIf Val(objApplication.version) >= 15 And Val(objApplication.version) < 16 Then
+                    ver = "excel2013"
+                ElseIf Val(objApplication.version) >= 16 Then
+                    ver = "excel2016"
+                End If
+            Finally
+                objApplication.Quit()
+                Marshal.ReleaseComObject(objApplication)
+                GC.Collect()
+            End Try
         Catch ex As Exception
             ver = "excel"
 
@@ -174,9 +178,9 @@ Public Class Zaltetor
 
 
     ''' <summary>
-    ''' Letters and digits pass through unchanged and every other character becomes "%" plus its hex
-    ''' code. For example, "a b" gives "a%20b", or "a+b" with the flag set. An empty input never
-    ''' enters the loop and returns Nothing.
+    ''' Letters and digits pass through unchanged and every other character becomes "%" plus the two
+    ''' hex digits of each of its UTF-8 bytes. For example, "a b" gives "a%20b", or "a+b" with the
+    ''' flag set. An empty input never enters the loop and returns Nothing.
     ''' </summary>
     Function URLEncode(ByVal StringToEncode As String, Optional ByVal UsePlusRatherThanHexForSpace As Boolean = False) As String
         Dim TempAns As String
@@ -184,7 +188,7 @@ Public Class Zaltetor
         CurChr = 1
         Do Until CurChr - 1 = Len(StringToEncode)
 
-            Select Case Asc(Mid(StringToEncode, CurChr, 1))
+            Select Case AscW(Mid(StringToEncode, CurChr, 1))
                 Case 48 To 57, 65 To 90, 97 To 122
                     TempAns = TempAns & Mid(StringToEncode, CurChr, 1)
                 Case 34
@@ -196,7 +200,12 @@ Public Class Zaltetor
                         TempAns = TempAns & "%" & Hex(32)
                     End If
                 Case Else
-                    TempAns = TempAns & "%" & Hex(Asc(Mid(StringToEncode, CurChr, 1)))
+                    ' A surrogate pair is one character.
+                    Dim length As Integer = If(Char.IsSurrogatePair(StringToEncode, CurChr - 1), 2, 1)
+                    For Each b As Byte In System.Text.Encoding.UTF8.GetBytes(Mid(StringToEncode, CurChr, length))
+                        TempAns = TempAns & "%" & b.ToString("X2")
+                    Next
+                    CurChr = CurChr + length - 1
             End Select
             CurChr = CurChr + 1
         Loop

@@ -35,23 +35,29 @@ Public Class Zaltetor
 
         Try
 
-            ' A separate Excel instance is created only to read its version number; 14 maps to
-            ' "excel2010", 15 to "excel2013", and 16 or above to "excel2016".
+            ' A separate Excel instance is created only to read its version number, such as "14.0"
+            ' in any locale; 14 maps to "excel2010", 15 to "excel2013", and 16 or above to
+            ' "excel2016".
             Dim ex As Object = CreateObject("Excel.Application")
-            If (CDec(ex.version) < 14) Then
-                ver = "excel2007"
-            ElseIf (CDec(ex.version) >= 14 And CDec(ex.version) < 15) Then
-                ver = "excel2010"
-            ElseIf (CDec(ex.version) >= 15 And CDec(ex.version) < 16) Then
-                ver = "excel2013"
-            ElseIf (CDec(ex.version) >= 16) Then
-                ver = "excel2016"
-            End If
+            Try
+                If (Val(ex.version) < 14) Then
+                    ver = "excel2007"
+                ElseIf (Val(ex.version) >= 14 And Val(ex.version) < 15) Then
+                    ver = "excel2010"
+                ElseIf (Val(ex.version) >= 15 And Val(ex.version) < 16) Then
+                    ver = "excel2013"
+                ElseIf (Val(ex.version) >= 16) Then
+                    ver = "excel2016"
+                End If
 
-            ' The instance is released and collected so that the extra Excel process can exit.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(ex)
+            Finally
+                ' Even when reading the version fails, the instance is quit, released and collected
+                ' so that the extra Excel process exits.
+                ex.Quit()
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(ex)
 
-            GC.Collect()
+                GC.Collect()
+            End Try
 
         Catch ex As Exception
             ' Any failure, including starting Excel, falls back to the generic tag.
@@ -216,9 +222,9 @@ Public Class Zaltetor
     End Sub
 
     ''' <summary>
-    ''' Only ASCII letters and digits pass through; every other character becomes "%" plus
-    ''' Hex(Asc(ch)). Example: "a b" gives "a%20b", or "a+b" when UsePlusRatherThanHexForSpace is
-    ''' True.
+    ''' Only ASCII letters and digits pass through; every other character becomes "%" plus the two
+    ''' hex digits of each of its UTF-8 bytes. Example: "a b" gives "a%20b", or "a+b" when
+    ''' UsePlusRatherThanHexForSpace is True, and "é" gives "%C3%A9".
     ''' </summary>
     Public Function URLEncode(ByVal StringToEncode As String, Optional ByVal UsePlusRatherThanHexForSpace As Boolean = False) As String
         Dim TempAns As String
@@ -228,7 +234,7 @@ Public Class Zaltetor
         ' For an empty input the loop never runs and the result is Nothing, which concatenates as
         ' an empty string.
         Do Until CurChr - 1 = Len(StringToEncode)
-            Select Case Asc(Mid(StringToEncode, CurChr, 1))
+            Select Case AscW(Mid(StringToEncode, CurChr, 1))
                 Case 48 To 57, 65 To 90, 97 To 122
                     TempAns = TempAns & Mid(StringToEncode, CurChr, 1)
                 Case 34
@@ -240,8 +246,12 @@ Public Class Zaltetor
                         TempAns = TempAns & "%" & Hex(32)
                     End If
                 Case Else
-                    TempAns = TempAns & "%" & _
-                        Hex(Asc(Mid(StringToEncode, CurChr, 1)))
+                    ' A surrogate pair is one character.
+                    Dim length As Integer = If(Char.IsSurrogatePair(StringToEncode, CurChr - 1), 2, 1)
+                    For Each b As Byte In System.Text.Encoding.UTF8.GetBytes(Mid(StringToEncode, CurChr, length))
+                        TempAns = TempAns & "%" & b.ToString("X2")
+                    Next
+                    CurChr = CurChr + length - 1
             End Select
 
             CurChr = CurChr + 1

@@ -117,4 +117,8 @@ End Class
 <System.Runtime.InteropServices.ProgId("Excel.Application")>
 Public Class ExcelApplication
     Public ReadOnly Property Version As String = "16.0"
+
+    ''' <summary>No Excel process stands behind this object, so there is nothing to close.</summary>
+    Public Sub Quit()
+    End Sub
 End Class
