@@ -38,23 +38,23 @@ Public Class Zaltetor
             ' A separate Excel instance is created only to read its version number, such as "14.0"
             ' in any locale; 14 maps to "excel2010", 15 to "excel2013", and 16 or above to
             ' "excel2016".
-            Dim ex As Object = CreateObject("Excel.Application")
+            Dim objApplication As Object = CreateObject("Excel.Application")
             Try
-                If (Val(ex.version) < 14) Then
+                If (Val(objApplication.version) < 14) Then
                     ver = "excel2007"
-                ElseIf (Val(ex.version) >= 14 And Val(ex.version) < 15) Then
+                ElseIf (Val(objApplication.version) >= 14 And Val(objApplication.version) < 15) Then
                     ver = "excel2010"
-                ElseIf (Val(ex.version) >= 15 And Val(ex.version) < 16) Then
+                ElseIf (Val(objApplication.version) >= 15 And Val(objApplication.version) < 16) Then
                     ver = "excel2013"
-                ElseIf (Val(ex.version) >= 16) Then
+                ElseIf (Val(objApplication.version) >= 16) Then
                     ver = "excel2016"
                 End If
 
             Finally
                 ' Even when reading the version fails, the instance is quit, released and collected
                 ' so that the extra Excel process exits.
-                ex.Quit()
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(ex)
+                objApplication.Quit()
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(objApplication)
 
                 GC.Collect()
             End Try
