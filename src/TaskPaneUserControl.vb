@@ -18,11 +18,11 @@ Public Class TaskPaneUserControl
     Private Sub UserControlWebBrowser1_NewWindow(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles UserControlWebBrowser1.NewWindow
         ' The href is read from the focused element, which is taken to be the link that asked for
         ' a new window.
-        Dim InventElem As HtmlElement = UserControlWebBrowser1.Document.ActiveElement
-        Dim InventLink As String = InventElem.GetAttribute("href")
+        Dim linkElement As HtmlElement = UserControlWebBrowser1.Document.ActiveElement
+        Dim linkHref As String = linkElement.GetAttribute("href")
         Dim linkUri As Uri = Nothing
-        If Uri.TryCreate(InventLink, UriKind.Absolute, linkUri) AndAlso (linkUri.Scheme = Uri.UriSchemeHttp OrElse linkUri.Scheme = Uri.UriSchemeHttps OrElse linkUri.Scheme = Uri.UriSchemeMailto) Then
-            System.Diagnostics.Process.Start(InventLink)
+        If Uri.TryCreate(linkHref, UriKind.Absolute, linkUri) AndAlso (linkUri.Scheme = Uri.UriSchemeHttp OrElse linkUri.Scheme = Uri.UriSchemeHttps OrElse linkUri.Scheme = Uri.UriSchemeMailto) Then
+            System.Diagnostics.Process.Start(linkHref)
         End If
         ' This runs even when the link was rejected, so no new window opens for it.
         e.Cancel = True
